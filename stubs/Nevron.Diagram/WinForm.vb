@@ -6,6 +6,8 @@ Namespace Nevron.Diagram.WinForm
     ''' <summary>Paints a document's active layer in document coordinates, for the view and the preview.</summary>
     Friend Module Painter
         Private ReadOnly centred As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+        ' The outline and stroke where no style says otherwise.
+        Private ReadOnly blackStroke As New NStrokeStyle(1, Color.Black)
 
         Friend Function Extent(document As NDrawingDocument) As RectangleF
             Dim result As RectangleF
@@ -25,7 +27,7 @@ Namespace Nevron.Diagram.WinForm
                 Dim connector = TryCast(element, NConnector)
                 Dim sheet = TryCast(document.StyleSheets.GetChildByName(element.StyleSheetName, -1), NStyleSheet)
                 Dim style = If(sheet Is Nothing, New NStyle, sheet.Style)
-                Dim stroke = If(style.StrokeStyle, New NStrokeStyle(1, Color.Black))
+                Dim stroke = If(style.StrokeStyle, blackStroke)
                 If shadow IsNot Nothing Then
                     Dim state = g.Save()
                     g.TranslateTransform(shadow.Offset.X, shadow.Offset.Y)
@@ -38,7 +40,7 @@ Namespace Nevron.Diagram.WinForm
                     g.DrawString(element.Text, font, Brushes.Black, element.Bounds, centred)
                     Continue For
                 End If
-                DrawArrowhead(g, path.PathPoints, If(style.EndArrowheadStyle.StrokeStyle, New NStrokeStyle(1, Color.Black)))
+                DrawArrowhead(g, path.PathPoints, If(style.EndArrowheadStyle.StrokeStyle, blackStroke))
                 Dim middle = PathMiddle(path)
                 Dim size = g.MeasureString(element.Text, font)
                 Dim backplane = If(style.TextStyle Is Nothing, Nothing, style.TextStyle.BackplaneStyle)
