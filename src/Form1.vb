@@ -159,10 +159,9 @@ Public Class Form1
         r.StyleSheetName = NDR.NameConnectorsStyleSheet
         r.Text = "CURVE"
         NDrawingDocument1.ActiveLayer.AddChild(r)
-        ' IIf evaluates both of its arguments, so GetChildAt(3) runs twice. A child that is not an
-        ' NPort yields Nothing, and Nothing is what Connect then receives.
-        r.StartPlug.Connect(CType(IIf(TypeOf question1Shape.Ports.GetChildAt(3) Is NPort, question1Shape.Ports.GetChildAt(3), Nothing), NPort))
-        r.EndPlug.Connect(CType(IIf(TypeOf endShape.Ports.GetChildAt(1) Is NPort, endShape.Ports.GetChildAt(1), Nothing), NPort))
+        ' A child that is not an NPort yields Nothing, and Nothing is what Connect then receives.
+        r.StartPlug.Connect(TryCast(question1Shape.Ports.GetChildAt(3), NPort))
+        r.EndPlug.Connect(TryCast(endShape.Ports.GetChildAt(1), NPort))
         ' This inserts the point at index 1, right after the start point, once both plugs are
         ' connected. (500, 600) lies to the right of QUESTION1 (x 300-400) and END (x 300-400), so
         ' the curve bends out to the right between them.
