@@ -188,8 +188,6 @@ Public Class Form1
         ' Use a zoom navigator to quickly zoom to commonly used zoom levels.
         panAndZoomControl.ShowZoomNavigator = True
 
-        Dim band As NViewportBand = panAndZoomControl.ViewportPreview.Band
-
         ' Refresh the pan and zoom control
         panAndZoomControl.Refresh()
 

@@ -166,15 +166,9 @@ Namespace Nevron.Diagram.WinForm
         End Sub
     End Class
 
-    Public Class NViewportBand
-        ''' <summary>The part of the document that the master view shows, in document coordinates.</summary>
-        Public Bounds As RectangleF
-    End Class
-
     ''' <summary>The master view's document scaled to fit, with the band over the part the view shows; pressing or dragging centres the view there.</summary>
     Public Class NViewportPreview
         Inherits Control
-        Public ReadOnly Band As New NViewportBand
 
         Public Sub New()
             Dock = DockStyle.Fill
@@ -204,8 +198,8 @@ Namespace Nevron.Diagram.WinForm
                 e.Graphics.Transform = m
                 Painter.Paint(e.Graphics, View.Document, Font)
                 e.Graphics.ResetTransform()
-                Band.Bounds = View.VisibleArea()
-                Dim corners = {Band.Bounds.Location, New PointF(Band.Bounds.Right, Band.Bounds.Bottom)}
+                Dim band = View.VisibleArea()
+                Dim corners = {band.Location, New PointF(band.Right, band.Bottom)}
                 m.TransformPoints(corners)
                 e.Graphics.DrawRectangle(Pens.Red, corners(0).X, corners(0).Y, corners(1).X - corners(0).X, corners(1).Y - corners(0).Y)
             End If
