@@ -28,7 +28,7 @@ Public Class Form1
         ' ZoomToWholeDocumentOnDoubleClick, ProcessMouseWheel, etc. found on the NViewInteractionOptions
         NDrawingView1.ViewLayout = ViewLayout.PageContinuous
 
-        '// Set the document padding.
+        ' Set the document padding.
         NDrawingView1.DocumentPadding = New NMargins(10)
 
         ' The document's BeginInit/EndInit pair is nested inside the view's pair, so the
@@ -155,17 +155,17 @@ Public Class Form1
         vh1.ToShape = endShape
 
         ' Create a Routable connector
-        Dim r As NRoutableConnector = New NRoutableConnector(RoutableConnectorType.Curve)
-        r.StyleSheetName = NDR.NameConnectorsStyleSheet
-        r.Text = "CURVE"
-        NDrawingDocument1.ActiveLayer.AddChild(r)
+        Dim routableConnector As NRoutableConnector = New NRoutableConnector(RoutableConnectorType.Curve)
+        routableConnector.StyleSheetName = NDR.NameConnectorsStyleSheet
+        routableConnector.Text = "CURVE"
+        NDrawingDocument1.ActiveLayer.AddChild(routableConnector)
         ' A child that is not an NPort yields Nothing, and Nothing is what Connect then receives.
-        r.StartPlug.Connect(TryCast(question1Shape.Ports.GetChildAt(3), NPort))
-        r.EndPlug.Connect(TryCast(endShape.Ports.GetChildAt(1), NPort))
+        routableConnector.StartPlug.Connect(TryCast(question1Shape.Ports.GetChildAt(3), NPort))
+        routableConnector.EndPlug.Connect(TryCast(endShape.Ports.GetChildAt(1), NPort))
         ' This inserts the point at index 1, right after the start point, once both plugs are
         ' connected. (500, 600) lies to the right of QUESTION1 (x 300-400) and END (x 300-400), so
         ' the curve bends out to the right between them.
-        r.InsertPoint(1, New NPointF(500, 600))
+        routableConnector.InsertPoint(1, New NPointF(500, 600))
 
         ' Define custom document style
         NDrawingDocument1.Style.ShadowStyle = New NShadowStyle(ShadowType.Drop, Color.Gray, New NPointL(5, 5), 1, New NLength(3))
