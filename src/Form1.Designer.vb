@@ -45,7 +45,7 @@ Partial Class Form1
         '
         'panAndZoomControl
         '
-        Me.panAndZoomControl.LargeZoomChangeFactor = CType(10UI, UInteger)
+        Me.panAndZoomControl.LargeZoomChangeFactor = 10UI
         Me.panAndZoomControl.Location = New System.Drawing.Point(12, 12)
         Me.panAndZoomControl.MasterView = Nothing
         Me.panAndZoomControl.Name = "panAndZoomControl"
